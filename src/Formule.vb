@@ -169,13 +169,6 @@ Partial Module Formule
         End Select
     End Function
 
-    Structure Momento
-        Public Ore As Short
-        Public Minuti As Short
-        Public Secondi As Single
-        Public Stringa As String
-    End Structure
-
     Public Function GPS(Angolo As Single, Optional F As String = "GPS", Optional D As Short = 0S, Optional S As String = "+-") As Angolo
         If UCase(F) <> "GPS" AndAlso UCase(F) <> "GP" Then F = "GPS"
         ' Only "+-", "NS" and "EO" are accepted. Anything else is shown with a sign.
