@@ -152,10 +152,10 @@ Partial Module Formule
                 ' Hours are not padded but minutes always have two digits, e.g. "7:05" or "7h05m".
                 HMS.Stringa = CStr(HMS.Ore & IIf(F = "0:0", ":", "h") & Format(HMS.Minuti, "00") & IIf(F = "0:0", "", "m"))
             Case "0:0:0", "0h0m0s"
-                ' In this branch minutes are truncated and the seconds keep their fraction, which
-                ' Format rounds to D decimals.
+                ' In this branch minutes are truncated and the seconds are rounded to D decimals,
+                ' so that 59.5 or more with no decimals carries to the minute.
                 HMS.Minuti = CShort(Int(((Giorno * 24) - HMS.Ore) * 60))
-                HMS.Secondi = ((Giorno * 24) - HMS.Ore) * 3600 - HMS.Minuti * 60
+                HMS.Secondi = CSng(System.Math.Round(((Giorno * 24) - HMS.Ore) * 3600 - HMS.Minuti * 60, D, MidpointRounding.AwayFromZero))
                 If HMS.Secondi = 60 Then
                     HMS.Secondi = 0
                     HMS.Minuti += 1S
@@ -297,7 +297,7 @@ Partial Module Formule
     Public Function ArcoTangente(Numeratore As Double, Denominatore As Double) As Double
         If Denominatore = 0 Then
             If Numeratore <> 0 Then
-                ArcoTangente = Math.PI / 2
+                ArcoTangente = Math.PI / 2 * Math.Sign(Numeratore)
             Else
                 ' With both arguments zero a message is shown and the function returns 0.
                 MsgBox("Errore" & vbCr & "Angolo indeterminato!", MsgBoxStyle.ApplicationModal)

@@ -31,6 +31,8 @@ Public Class FormuleTest
         Assert.Equal("0:00", HMS(0.9999).Stringa)
         Assert.Equal("12h17m46.7s", HMS(0.5123456, "0h0m0s", 1).Stringa)
         Assert.Equal("12:00", HMS(0.5, "ore").Stringa)
+        ' 1:01:00 as the window's fraction of a day, just under the minute: the seconds carry.
+        Assert.Equal("1:01:00", HMS((1 + 1 / 60) / 24, "0:0:0").Stringa)
     End Sub
 
     <Fact>
