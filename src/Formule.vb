@@ -81,7 +81,7 @@ Partial Module Formule
     End Function
 
     Public Function CalcolaΔT(Anno As Short, Mese As Short)
-        Dim Mesi, t As Single
+        Dim ΔAnni, t As Single
         ' Mid-month decimal year, e.g. March 2024 gives 2024 + 2.5/12 ≈ 2024.208. The result goes
         ' to the module-level ΔT in seconds.
         Dim Anni As Single = CSng(Anno + ((Mese - 0.5) / 12))
@@ -92,38 +92,38 @@ Partial Module Formule
             t = (Anni - 1000) / 100
             ΔT = 1574.2 - 556.01 * t + 71.23472 * t ^ 2 + 0.319781 * t ^ 3 - 0.8503463 * t ^ 4 - 0.005050998 * t ^ 5 + 0.0083572073 * t ^ 6
         ElseIf Anni >= 1601 AndAlso Anni < 1701 Then
-            Mesi = Anni - 1600
-            ΔT = 120 - 0.9808 * Mesi - 0.01532 * Mesi ^ 2 + Mesi ^ 3 / 7129
+            ΔAnni = Anni - 1600
+            ΔT = 120 - 0.9808 * ΔAnni - 0.01532 * ΔAnni ^ 2 + ΔAnni ^ 3 / 7129
         ElseIf Anni >= 1701 AndAlso Anni < 1801 Then
-            Mesi = Anni - 1700
-            ΔT = 8.83 + 0.1603 * Mesi - 0.0059285 * Mesi ^ 2 + 0.00013336 * Mesi ^ 3 - Mesi ^ 4 / 1174000
+            ΔAnni = Anni - 1700
+            ΔT = 8.83 + 0.1603 * ΔAnni - 0.0059285 * ΔAnni ^ 2 + 0.00013336 * ΔAnni ^ 3 - ΔAnni ^ 4 / 1174000
         ElseIf Anni >= 1801 AndAlso Anni < 1861 Then
-            Mesi = Anni - 1800
-            ΔT = 13.72 - 0.332447 * Mesi + 0.0068612 * Mesi ^ 2 + 0.0041116 * Mesi ^ 3 - 0.00037436 * Mesi ^ 4 + 0.0000121272 * Mesi ^ 5 - 0.0000001699 * Mesi ^ 6 + 0.000000000875 * Mesi ^ 7
+            ΔAnni = Anni - 1800
+            ΔT = 13.72 - 0.332447 * ΔAnni + 0.0068612 * ΔAnni ^ 2 + 0.0041116 * ΔAnni ^ 3 - 0.00037436 * ΔAnni ^ 4 + 0.0000121272 * ΔAnni ^ 5 - 0.0000001699 * ΔAnni ^ 6 + 0.000000000875 * ΔAnni ^ 7
         ElseIf Anni >= 1861 AndAlso Anni < 1901 Then
-            Mesi = Anni - 1860
-            ΔT = 7.62 + 0.5737 * Mesi - 0.251754 * Mesi ^ 2 + 0.01680668 * Mesi ^ 3 - 0.0004473624 * Mesi ^ 4 + Mesi ^ 5 / 233174
+            ΔAnni = Anni - 1860
+            ΔT = 7.62 + 0.5737 * ΔAnni - 0.251754 * ΔAnni ^ 2 + 0.01680668 * ΔAnni ^ 3 - 0.0004473624 * ΔAnni ^ 4 + ΔAnni ^ 5 / 233174
         ElseIf Anni >= 1901 AndAlso Anni < 1921 Then
-            Mesi = Anni - 1900
-            ΔT = -2.79 + 1.494119 * Mesi - 0.0598939 * Mesi ^ 2 + 0.0061966 * Mesi ^ 3 - 0.000197 * Mesi ^ 4
+            ΔAnni = Anni - 1900
+            ΔT = -2.79 + 1.494119 * ΔAnni - 0.0598939 * ΔAnni ^ 2 + 0.0061966 * ΔAnni ^ 3 - 0.000197 * ΔAnni ^ 4
         ElseIf Anni >= 1921 AndAlso Anni < 1942 Then
-            Mesi = Anni - 1920
-            ΔT = 21.2 + 0.84493 * Mesi - 0.0761 * Mesi ^ 2 + 0.0020936 * Mesi ^ 3
+            ΔAnni = Anni - 1920
+            ΔT = 21.2 + 0.84493 * ΔAnni - 0.0761 * ΔAnni ^ 2 + 0.0020936 * ΔAnni ^ 3
         ElseIf Anni >= 1942 AndAlso Anni < 1962 Then
             ' Each interval is measured from its own reference year, which may be its middle, so
-            ' Mesi can be negative here and below.
-            Mesi = Anni - 1950
-            ΔT = 29.07 + 0.407 * Mesi - Mesi ^ 2 / 233 + Mesi ^ 3 / 2547
+            ' ΔAnni can be negative here and below.
+            ΔAnni = Anni - 1950
+            ΔT = 29.07 + 0.407 * ΔAnni - ΔAnni ^ 2 / 233 + ΔAnni ^ 3 / 2547
         ElseIf Anni >= 1962 AndAlso Anni < 1987 Then
-            Mesi = Anni - 1975
-            ΔT = 45.45 + 1.067 * Mesi - Mesi ^ 2 / 260 - Mesi ^ 3 / 718
+            ΔAnni = Anni - 1975
+            ΔT = 45.45 + 1.067 * ΔAnni - ΔAnni ^ 2 / 260 - ΔAnni ^ 3 / 718
         ElseIf Anni >= 1987 AndAlso Anni < 2006 Then
-            Mesi = Anni - 2000
-            ΔT = 63.86 + 0.3345 * Mesi - 0.060374 * Mesi ^ 2 + 0.0017275 * Mesi ^ 3 + 0.000651814 * Mesi ^ 4 + 0.00002373599 * Mesi ^ 5
+            ΔAnni = Anni - 2000
+            ΔT = 63.86 + 0.3345 * ΔAnni - 0.060374 * ΔAnni ^ 2 + 0.0017275 * ΔAnni ^ 3 + 0.000651814 * ΔAnni ^ 4 + 0.00002373599 * ΔAnni ^ 5
         ElseIf Anni >= 2006 AndAlso Anni < 2051 Then
-            ' Example: for 2024, Mesi ≈ 24 gives 62.92 + 7.73 + 3.22 ≈ 73.9 s.
-            Mesi = Anni - 2000
-            ΔT = 62.92 + 0.32217 * Mesi + 0.005589 * Mesi ^ 2
+            ' Example: for 2024, ΔAnni ≈ 24 gives 62.92 + 7.73 + 3.22 ≈ 73.9 s.
+            ΔAnni = Anni - 2000
+            ΔT = 62.92 + 0.32217 * ΔAnni + 0.005589 * ΔAnni ^ 2
         ElseIf Anni >= 2051 AndAlso Anni < 2151 Then
             ΔT = -20 + 32 * ((Anni - 1820) / 100) ^ 2 - 0.5628 * (2150 - Anni)
         ElseIf Anni >= 2151 Then
