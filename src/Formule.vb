@@ -150,7 +150,7 @@ Partial Module Formule
                     If HMS.Ore = 24 Then HMS.Ore = 0
                 End If
                 ' Hours are not padded but minutes always have two digits, e.g. "7:05" or "7h05m".
-                HMS.Stringa = CStr(HMS.Ore & IIf(F = "0:0", ":", "h") & Format(HMS.Minuti, "00") & IIf(F = "0:0", "", "m"))
+                HMS.Stringa = HMS.Ore & IIf(F = "0:0", ":", "h") & Format(HMS.Minuti, "00") & IIf(F = "0:0", "", "m")
             Case "0:0:0", "0h0m0s"
                 ' In this branch minutes are truncated and the seconds are rounded to D decimals,
                 ' so that 59.5 or more with no decimals carries to the minute.
@@ -165,7 +165,7 @@ Partial Module Formule
                         If HMS.Ore = 24 Then HMS.Ore = 0
                     End If
                 End If
-                HMS.Stringa = CStr(HMS.Ore & IIf(F = "0:0:0", ":", "h") & Format(HMS.Minuti, "00") & IIf(F = "0:0:0", ":", "m") & Format(HMS.Secondi, "00" & IIf(D > 0, ".", "") & StrDup(D, "0")) & IIf(F = "0:0:0", "", "s"))
+                HMS.Stringa = HMS.Ore & IIf(F = "0:0:0", ":", "h") & Format(HMS.Minuti, "00") & IIf(F = "0:0:0", ":", "m") & Format(HMS.Secondi, "00" & IIf(D > 0, ".", "") & StrDup(D, "0")) & IIf(F = "0:0:0", "", "s")
         End Select
     End Function
 
@@ -184,7 +184,7 @@ Partial Module Formule
                 If GPS.Primi = 60 Then
                     GPS.Primi = 0 : GPS.Gradi += 1S
                 End If
-                GPS.Stringa = Format(GPS.Gradi, "0°") & Format(GPS.Primi, "00" & IIf(D > 0, ".", "") & StrDup(D, "0")) & "'"
+                GPS.Stringa = Format(GPS.Gradi, "0°") & Format(GPS.Primi, "00" & IIf(D > 0, ".", "") & StrDup(D, "0")) & Apostrofo
             Case "GPS"
                 ' Minutes are truncated so that the rounding happens only in the seconds. Example:
                 ' 12.5° becomes 12°30'00".
@@ -199,11 +199,11 @@ Partial Module Formule
             Case "+-"
                 ' An angle that shows as all zeros gets no sign, and negative values get an en
                 ' dash.
-                GPS.Stringa = CStr(Switch(GPS.Gradi + GPS.Primi + GPS.Secondi = 0, "", Angolo > 0, "+", Angolo < 0, "–") & GPS.Stringa)
+                GPS.Stringa = Switch(GPS.Gradi + GPS.Primi + GPS.Secondi = 0, "", Angolo > 0, "+", Angolo < 0, "–") & GPS.Stringa
             Case "NS"
-                GPS.Stringa = CStr(GPS.Stringa & Switch(GPS.Gradi + GPS.Primi + GPS.Secondi = 0, "", Angolo > 0, " N", Angolo < 0, " S"))
+                GPS.Stringa = GPS.Stringa & Switch(GPS.Gradi + GPS.Primi + GPS.Secondi = 0, "", Angolo > 0, " N", Angolo < 0, " S")
             Case "EO"
-                GPS.Stringa = CStr(GPS.Stringa & Switch(GPS.Gradi + GPS.Primi + GPS.Secondi = 0, "", Angolo > 0, " E", Angolo < 0, " O"))
+                GPS.Stringa = GPS.Stringa & Switch(GPS.Gradi + GPS.Primi + GPS.Secondi = 0, "", Angolo > 0, " E", Angolo < 0, " O")
         End Select
     End Function
 
@@ -281,10 +281,8 @@ Partial Module Formule
     ''' beyond ±1 return ±π/2 instead of failing in the square root.
     ''' </summary>
     Public Function ArcoSeno(Angolo As Double) As Double
-        Dim Sgn As Double
         If Math.Abs(Angolo) >= 1 Then
-            Sgn = Math.Sign(Angolo)
-            ArcoSeno = Math.PI / 2 * Sgn
+            ArcoSeno = Math.PI / 2 * Math.Sign(Angolo)
         Else
             ArcoSeno = Math.Atan(Angolo / Math.Sqrt(1 - Angolo ^ 2))
         End If
