@@ -1,5 +1,5 @@
 ''' <summary>
-''' The rules that the jobs rest on. Module Formule is shared state, so the tests do not run in
+''' The formulas' rules. Module Formule is shared state, so the tests do not run in
 ''' parallel.
 ''' </summary>
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>

@@ -1,5 +1,5 @@
 ''' <summary>
-''' The jobs, through the main window as the program starts it.
+''' The main window as the program starts it.
 ''' </summary>
 Public Class PrincipaleTest
 
